@@ -23,7 +23,7 @@ Public Class Form1
         ' The name is compared after trimming and lowercasing, so case and surrounding spaces in
         ' the XML do not matter. Any other value, or a missing field, is rejected.
         If DEV_NAME.Trim.ToLower.Equals("pelretia_c12") Then
-            Me.ToolStripLabel2.Text = filepath.Substring(filepath.LastIndexOf("\") + 1)
+            Me.ToolStripLabel2.Text = Path.GetFileName(filepath)
             ' Tag 1 routes the upload button to UploadHostFile.
             Me.ToolStripLabel2.Tag = 1
             ' The full local path is kept here and read back by the upload method. ToolStripLabel2
@@ -354,7 +354,7 @@ Public Class Form1
         ' The FTP parameters must be set before a pick or upload reaches FtpFileExists or
         ' FtpUpload2. QueryCount must run before a pick, because LoadData iterates the three
         ' dictionaries.
-        UtsFtp.InitConnectParams(Me.FtpPort, Me.FtpUser, Me.FtpPwd)
+        UtsFtp.InitConnectParams(Me.FtpHost, Me.FtpPort, Me.FtpUser, Me.FtpPwd)
         Me.QueryCount()
         QueryData("tbl_devmode_firmware_info")
     End Sub
@@ -365,7 +365,7 @@ Public Class Form1
         Dim DEV_NAME = XmlFieldExistsf(filepath, "DEV_INTERFACE")
         ' Three DEV_INTERFACE values are accepted, compared trimmed and case-insensitively.
         If DEV_NAME.Trim.ToLower.Equals("RS485Active".ToLower) OrElse DEV_NAME.Trim.ToLower.Equals("VirtualObject".ToLower) OrElse DEV_NAME.Trim.ToLower.Equals("RS485Polling".ToLower) Then
-            Me.ToolStripLabel2.Text = filepath.Substring(filepath.LastIndexOf("\") + 1)
+            Me.ToolStripLabel2.Text = Path.GetFileName(filepath)
             Me.ToolStripLabel2.Tag = 2
             Me.ToolStripLabel1.Tag = filepath
             Dim devDict As Dictionary(Of String, String) = New Dictionary(Of String, String)
@@ -382,9 +382,9 @@ Public Class Form1
     Private Sub Button12_Click(sender As Object, e As EventArgs) Handles Button12.Click
         Dim filepath = SelecthexFile()
         If String.IsNullOrEmpty(filepath) Then Exit Sub
-        ' The name after the last backslash becomes the FTP file name and the firmware key in the
+        ' The file name without its folder becomes the FTP file name and the firmware key in the
         ' grid.
-        Dim FirmwareName = filepath.Substring(filepath.LastIndexOf("\") + 1)
+        Dim FirmwareName = Path.GetFileName(filepath)
         If IsFirmwareNameValid(FirmwareName) Then
             Dim FirmwareDescript = FirmwareName.Split("_")
             Me.ToolStripLabel2.Text = FirmwareName
@@ -712,7 +712,7 @@ Public Class Form1
         If String.IsNullOrEmpty(Me.TextBox1.Text) Then MsgBox("请填写上传者") : Exit Sub
         If String.IsNullOrEmpty(Me.TextBox2.Text) Then MsgBox("备注不能为空！请填写备注！") : Exit Sub
 
-        Dim FileName = filepath.Substring(filepath.LastIndexOf("\") + 1)
+        Dim FileName = Path.GetFileName(filepath)
         Dim UploadDateTime = Now.ToString("yyyy-MM-dd HH:mm:ss.fff")
         Dim MD5Val = GetStringMd5(filepath)
         Dim Author = SqlText(Me.TextBox1.Text.Trim)
@@ -746,7 +746,7 @@ Public Class Form1
         QueryData("tbl_devmode_firmware_info")
     End Sub
 
-    Private Sub Button10_Click(sender As Object, e As EventArgs) Handles Button10.Click, Button6.Click, Button3.Click
+    Private Sub Button10_Click(sender As Object, e As EventArgs) Handles Button10.Click, Button6.Click, Button3.Click, Button14.Click
         QueryData2("tbl_model_file_data")
     End Sub
 End Class
