@@ -23,8 +23,6 @@ Public Class Grid
 
     Public Sub New()
         Controls.Add(_view)
-        ' A ticked or unticked checkbox is committed at once, so its Text is current.
-        AddHandler _view.CurrentCellDirtyStateChanged, Sub() _view.CommitEdit(DataGridViewDataErrorContexts.Commit)
     End Sub
 
     Public Shadows Property DefaultFont As Font
@@ -147,9 +145,10 @@ Public Class Cell
     Public Property Text As String
         Get
             If _row = 0 Then Return _view.Columns(_col).HeaderText
-            Dim value = _view.Rows(_row - 1).Cells(_col).Value
-            If TypeOf _view.Columns(_col) Is DataGridViewCheckBoxColumn Then Return If(CBool(If(value, False)), "1", "0")
-            Return If(value Is Nothing, "", value.ToString())
+            Dim viewCell = _view.Rows(_row - 1).Cells(_col)
+            ' A checkbox the user just clicked may still be in edit mode, so its edited value counts.
+            If TypeOf viewCell Is DataGridViewCheckBoxCell Then Return If(CBool(If(viewCell.EditedFormattedValue, False)), "1", "0")
+            Return If(viewCell.Value Is Nothing, "", viewCell.Value.ToString())
         End Get
         Set(value As String)
             If _row = 0 Then
