@@ -1,4 +1,4 @@
-Module Program
+Public Module Program
     ''' <summary>
     ''' Opens the main window with the database and FTP parameters from App.config.
     ''' </summary>
