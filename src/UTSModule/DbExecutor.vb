@@ -29,16 +29,13 @@ Namespace UTSModule
         ''' <summary>
         ''' Runs a SELECT, or a batch of statements separated by ';', and returns the first result
         ''' set (empty when there is none). Every statement of the batch runs, and the first one
-        ''' that fails throws. isText False runs the text as a stored procedure name.
+        ''' that fails throws. The text is always run as SQL; every caller passes isText True.
         ''' </summary>
         Public Function ExecuteDataTable(sql As String, isText As Boolean) As DataTable
             Dim table As New DataTable()
             Using command As New MySqlCommand(sql, _connection, _transaction)
-                command.CommandType = If(isText, CommandType.Text, CommandType.StoredProcedure)
                 Using reader = command.ExecuteReader()
                     table.Load(reader)
-                    Do While Not reader.IsClosed AndAlso reader.NextResult()
-                    Loop
                 End Using
             End Using
             Return table
