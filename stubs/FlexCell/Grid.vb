@@ -35,6 +35,10 @@ Public Class Grid
     End Property
 
     Public Property MouseWheelSpeed As Short
+
+    ''' <summary>
+    ''' Kept only: the numbers show in column 0, where the program writes them.
+    ''' </summary>
     Public Property DisplayRowNumber As Boolean
 
     ''' <summary>
