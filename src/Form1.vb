@@ -517,12 +517,13 @@ Public Class Form1
                 sqlstring = $"INSERT INTO `pelretia_rcu_db`.`tbl_firmware_upload_logs` (`DateTime`,`AppType`,`FilePath`,`FileName`,`Ver`,`MD5Val`,`Handler`,`Remark`,`PC_MAC`,`PC_NAME`,`IsValid`,`Luncher_Ver`,`HOTEL_ID`,`ROOM_TYPE_ID`) VALUES ('{UploadDateTime}','App_Cfg','{FilePath_log}','{SqlText(Me.ToolStripLabel2.Text)}','{SqlText(FirmwareVersion)}','{MD5Val}','{Author}','{SqlText(Me.TextBox2.Text.Trim)}','{SqlText(PC_MAC)}','{SqlText(System.Environment.UserName)}',1,'C1_L4',0,0)"
                 Stringli.Append(sqlstring)
                 ' All INSERT statements go as one string in one transaction, so the grid rows and
-                ' the log row are stored together or not at all. The file is already on the FTP
-                ' server by this point, whatever the outcome.
-                Me.Add_room_type_circuit_powers(Stringli.ToString)
+                ' the log row are stored together or not at all.
+                If Not Me.Add_room_type_circuit_powers(Stringli.ToString) Then Throw New Exception("数据库写入失败")
                 MsgBox("上传成功")
             End If
         Catch ex As Exception
+            ' Nothing was stored, so the file leaves the server again and the upload can be retried.
+            UtsFtp.CreateObject.FtpDeleteFile(FtpToPath)
             MsgBox($"文件上传失败!{vbCrLf}{ex.Message}")
         End Try
 
@@ -574,10 +575,12 @@ Public Class Form1
                 ' The directory gets the same backslash doubling as the log row's file path.
                 sqlstring = $"INSERT INTO `pelretia_rcu_db`.`tbl_model_file_data` (`Available`,`Directory`,`XML_FileName`,`UploadDateTime`,`Author`,`XLM_MD5`,`Remark`,`Brand`,`ModelNo`,`ModelName`,`Description`,`Image`,`DAT_FileName`,`Version`,`DAT_MD5`,`PartNumber`) VALUES (1,'{$"\Data\Model\RCUModel".Replace("\", "\\")}','{SqlText(Me.ToolStripLabel2.Text)}','{UploadDateTime}','{Author}','{MD5Val}','{SqlText(Me.TextBox2.Text.Trim)}','','','','','','','','','');"
                 Stringli.Append(sqlstring)
-                Me.Add_room_type_circuit_powers(Stringli.ToString)
+                If Not Me.Add_room_type_circuit_powers(Stringli.ToString) Then Throw New Exception("数据库写入失败")
                 MsgBox("上传成功")
             End If
         Catch ex As Exception
+            ' Nothing was stored, so the file leaves the server again and the upload can be retried.
+            UtsFtp.CreateObject.FtpDeleteFile(FtpToPath)
             MsgBox($"文件上传失败!{vbCrLf}{ex.Message}")
         End Try
     End Sub
@@ -651,10 +654,12 @@ Public Class Form1
                 Next
                 sqlstring = $"INSERT INTO `pelretia_rcu_db`.`tbl_model_file_data` (`Available`,`Directory`,`XML_FileName`,`UploadDateTime`,`Author`,`XLM_MD5`,`Remark`,`Brand`,`ModelNo`,`ModelName`,`Description`,`Image`,`DAT_FileName`,`Version`,`DAT_MD5`,`PartNumber`) VALUES (1,'{$"\Data\Model\485Model".Replace("\", "\\")}','{SqlText(Me.ToolStripLabel2.Text)}','{UploadDateTime}','{Author}','{MD5Val}','{SqlText(Me.TextBox2.Text.Trim)}','','','','','','','','','');"
                 Stringli.Append(sqlstring)
-                Me.Add_room_type_circuit_powers(Stringli.ToString)
+                If Not Me.Add_room_type_circuit_powers(Stringli.ToString) Then Throw New Exception("数据库写入失败")
                 MsgBox("上传成功")
             End If
         Catch ex As Exception
+            ' Nothing was stored, so the file leaves the server again and the upload can be retried.
+            UtsFtp.CreateObject.FtpDeleteFile(FtpToPath)
             MsgBox($"文件上传失败!{vbCrLf}{ex.Message}")
         End Try
     End Sub
@@ -729,10 +734,12 @@ Public Class Form1
             Else
                 sqlstring = $"INSERT INTO `pelretia_rcu_db`.`tbl_model_file_data` (`Available`,`Directory`,`XML_FileName`,`UploadDateTime`,`Author`,`XLM_MD5`,`Remark`,`Brand`,`ModelNo`,`ModelName`,`Description`,`Image`,`DAT_FileName`,`Version`,`DAT_MD5`,`PartNumber`) VALUES (1,'{$"\Data\Model\BaseModel".Replace("\", "\\")}','{SqlText(FileName)}','{UploadDateTime}','{Author}','{MD5Val}','{SqlText(Me.TextBox2.Text.Trim)}','','','','','','','','','');"
                 Stringli.Append(sqlstring)
-                Me.Add_room_type_circuit_powers(Stringli.ToString)
+                If Not Me.Add_room_type_circuit_powers(Stringli.ToString) Then Throw New Exception("数据库写入失败")
                 MsgBox("上传成功")
             End If
         Catch ex As Exception
+            ' Nothing was stored, so the file leaves the server again and the upload can be retried.
+            UtsFtp.CreateObject.FtpDeleteFile(FtpToPath)
             MsgBox($"文件上传失败!{vbCrLf}{ex.Message}")
         End Try
 

@@ -61,5 +61,16 @@ Namespace UTSModule
                 Return 0
             End Try
         End Function
+
+        ''' <summary>
+        ''' Deletes the file at remotePath. A file that is not there, or a refusal, is ignored.
+        ''' </summary>
+        Public Sub FtpDeleteFile(remotePath As String)
+            Try
+                Using response = CreateRequest(remotePath, WebRequestMethods.Ftp.DeleteFile).GetResponse()
+                End Using
+            Catch ex As WebException
+            End Try
+        End Sub
     End Class
 End Namespace

@@ -107,23 +107,28 @@ Public Class JobTests
     End Sub
 
     ''' <summary>
-    ''' Picks the file, unticks the first grid row, uploads, and checks the copy on the FTP server
-    ''' and that each grid row is stored once, FirmwareEnable 0 for the unticked row alone.
+    ''' Picks the file and uploads it with a user name too long for the database, which must fail
+    ''' and leave the file off the server. Then picks it again, unticks the first grid row, uploads,
+    ''' and checks the copy on the FTP server and that each grid row is stored once, FirmwareEnable 0
+    ''' for the unticked row alone.
     ''' </summary>
     Private Shared Sub PickAndUpload(driver As ProgramDriver, pickButton As String, pickedFile As String, ftpFolder As String, nameColumn As String)
         driver.SeedCombination()
+        driver.FilesToPick.Enqueue(pickedFile)
         driver.FilesToPick.Enqueue(pickedFile)
         Dim rows = 0
         Dim unticked As String() = Nothing
         driver.Run(
             Sub()
                 driver.Click(pickButton)
+                driver.Upload(TooLongUser, "upload remark")
+                driver.Click(pickButton)
                 rows = driver.Grid.Rows - 1
                 driver.Grid.Cell(1, 7).Text = "0"
                 unticked = {driver.Grid.Cell(1, 2).Text, driver.Grid.Cell(1, 4).Text, driver.Grid.Cell(1, 6).Text}
                 driver.Upload("alice", "upload remark")
             End Sub)
-        Assert.Equal({"是否填写完设备有效固件", "上传成功"}, driver.Messages)
+        Assert.Equal({"是否填写完设备有效固件", RefusedByDatabase, "是否填写完设备有效固件", "上传成功"}, driver.Messages)
         Dim name = Path.GetFileName(pickedFile)
         Assert.Equal(File.ReadAllBytes(pickedFile), File.ReadAllBytes(Path.Combine(ProgramDriver.FtpRoot, ftpFolder, name)))
         Dim stored = ProgramDriver.Query($"SELECT HostName, FirmwareName, DevName, FirmwareEnable FROM tbl_devmode_firmware_info WHERE {nameColumn} = @p0 AND UserName = 'alice'", name)
@@ -137,17 +142,26 @@ Public Class JobTests
         Using driver As New ProgramDriver()
             Dim baseFile = driver.WriteFile($"base_{driver.Number}.xml", "<Base/>")
             driver.FilesToPick.Enqueue(baseFile)
+            driver.FilesToPick.Enqueue(baseFile)
             driver.Run(
                 Sub()
-                    driver.Control(Of TextBox)("TextBox1").Text = "O'Brien\x"
                     driver.Control(Of TextBox)("TextBox2").Text = "it's C:\tmp"
+                    driver.Control(Of TextBox)("TextBox1").Text = TooLongUser
+                    driver.Click("Button16")
+                    driver.Control(Of TextBox)("TextBox1").Text = "O'Brien\x"
                     driver.Click("Button16")
                 End Sub)
-            Assert.Equal({"上传成功"}, driver.Messages)
+            Assert.Equal({RefusedByDatabase, "上传成功"}, driver.Messages)
             Assert.Equal(File.ReadAllBytes(baseFile), File.ReadAllBytes(Path.Combine(ProgramDriver.FtpRoot, "Data/Model/BaseModel", Path.GetFileName(baseFile))))
             AssertModelRow(baseFile, "\Data\Model\BaseModel", "O'Brien\x", "it's C:\tmp")
         End Using
     End Sub
+
+    ''' <summary>
+    ''' Longer than the Author and UserName columns, so the database refuses the upload's rows.
+    ''' </summary>
+    Private Shared ReadOnly TooLongUser As New String("u"c, 65)
+    Private Const RefusedByDatabase As String = "文件上传失败!" & vbCrLf & "数据库写入失败"
 
     Private Shared Sub AssertModelRow(modelFile As String, directory As String, author As String, remark As String)
         Dim model = ProgramDriver.Query("SELECT Directory, XLM_MD5, Author, Remark, Available FROM tbl_model_file_data WHERE XML_FileName = @p0", Path.GetFileName(modelFile))
