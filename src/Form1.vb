@@ -518,7 +518,7 @@ Public Class Form1
                 Stringli.Append(sqlstring)
                 ' All INSERT statements go as one string in one transaction, so the grid rows and
                 ' the log row are stored together or not at all.
-                If Not Me.Add_room_type_circuit_powers(Stringli.ToString) Then Throw New Exception("数据库写入失败")
+                If Not Me.ExecuteInTransaction(Stringli.ToString) Then Throw New Exception("数据库写入失败")
                 MsgBox("上传成功")
             End If
         Catch ex As Exception
@@ -575,7 +575,7 @@ Public Class Form1
                 ' The directory gets the same backslash doubling as the log row's file path.
                 sqlstring = $"INSERT INTO `pelretia_rcu_db`.`tbl_model_file_data` (`Available`,`Directory`,`XML_FileName`,`UploadDateTime`,`Author`,`XLM_MD5`,`Remark`,`Brand`,`ModelNo`,`ModelName`,`Description`,`Image`,`DAT_FileName`,`Version`,`DAT_MD5`,`PartNumber`) VALUES (1,'{$"\Data\Model\RCUModel".Replace("\", "\\")}','{SqlText(Me.ToolStripLabel2.Text)}','{UploadDateTime}','{Author}','{MD5Val}','{SqlText(Me.TextBox2.Text.Trim)}','','','','','','','','','');"
                 Stringli.Append(sqlstring)
-                If Not Me.Add_room_type_circuit_powers(Stringli.ToString) Then Throw New Exception("数据库写入失败")
+                If Not Me.ExecuteInTransaction(Stringli.ToString) Then Throw New Exception("数据库写入失败")
                 MsgBox("上传成功")
             End If
         Catch ex As Exception
@@ -654,7 +654,7 @@ Public Class Form1
                 Next
                 sqlstring = $"INSERT INTO `pelretia_rcu_db`.`tbl_model_file_data` (`Available`,`Directory`,`XML_FileName`,`UploadDateTime`,`Author`,`XLM_MD5`,`Remark`,`Brand`,`ModelNo`,`ModelName`,`Description`,`Image`,`DAT_FileName`,`Version`,`DAT_MD5`,`PartNumber`) VALUES (1,'{$"\Data\Model\485Model".Replace("\", "\\")}','{SqlText(Me.ToolStripLabel2.Text)}','{UploadDateTime}','{Author}','{MD5Val}','{SqlText(Me.TextBox2.Text.Trim)}','','','','','','','','','');"
                 Stringli.Append(sqlstring)
-                If Not Me.Add_room_type_circuit_powers(Stringli.ToString) Then Throw New Exception("数据库写入失败")
+                If Not Me.ExecuteInTransaction(Stringli.ToString) Then Throw New Exception("数据库写入失败")
                 MsgBox("上传成功")
             End If
         Catch ex As Exception
@@ -688,14 +688,14 @@ Public Class Form1
     ''' Runs the whole batch in one transaction. Returns False for empty input, or after rolling
     ''' back on any failure. An exception from Open is not caught here and reaches the caller.
     ''' </summary>
-    Public Function Add_room_type_circuit_powers(insertClunm As String) As Boolean
-        If String.IsNullOrEmpty(insertClunm) Then Return False
+    Public Function ExecuteInTransaction(insertSql As String) As Boolean
+        If String.IsNullOrEmpty(insertSql) Then Return False
         Dim data As DataTable
         Using oExec = New DbExecutor(DbExecutor.DbTypeEnum.Mysql, Me.DbConnString)
             oExec.Open()
             Try
                 oExec.BeginTransaction()
-                data = oExec.ExecuteDataTable(insertClunm, True)
+                data = oExec.ExecuteDataTable(insertSql, True)
                 oExec.CommitTransaction()
             Catch ex As Exception
                 oExec.RollbackTransaction()
@@ -734,7 +734,7 @@ Public Class Form1
             Else
                 sqlstring = $"INSERT INTO `pelretia_rcu_db`.`tbl_model_file_data` (`Available`,`Directory`,`XML_FileName`,`UploadDateTime`,`Author`,`XLM_MD5`,`Remark`,`Brand`,`ModelNo`,`ModelName`,`Description`,`Image`,`DAT_FileName`,`Version`,`DAT_MD5`,`PartNumber`) VALUES (1,'{$"\Data\Model\BaseModel".Replace("\", "\\")}','{SqlText(FileName)}','{UploadDateTime}','{Author}','{MD5Val}','{SqlText(Me.TextBox2.Text.Trim)}','','','','','','','','','');"
                 Stringli.Append(sqlstring)
-                If Not Me.Add_room_type_circuit_powers(Stringli.ToString) Then Throw New Exception("数据库写入失败")
+                If Not Me.ExecuteInTransaction(Stringli.ToString) Then Throw New Exception("数据库写入失败")
                 MsgBox("上传成功")
             End If
         Catch ex As Exception

@@ -99,7 +99,7 @@ Public Class RuleTests
         Dim form As New Form1 With {.DbConnString = Configuration.ConfigurationManager.AppSettings("DbConnString")}
         Dim user = $"batch_{DateTime.Now.Ticks}"
         Dim batch = $"INSERT INTO tbl_devmode_firmware_info (UserName) VALUES ('{user}');{vbCrLf}INSERT INTO no_such_table VALUES (1);"
-        Assert.False(form.Add_room_type_circuit_powers(batch))
+        Assert.False(form.ExecuteInTransaction(batch))
         Assert.Equal(0L, ProgramDriver.Query("SELECT COUNT(*) FROM tbl_devmode_firmware_info WHERE UserName = @p0", user).Rows(0)(0))
     End Sub
 
