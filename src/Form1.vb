@@ -19,7 +19,7 @@ Public Class Form1
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
         Dim filepath = SelectXmlFile()
         If String.IsNullOrEmpty(filepath) Then Exit Sub
-        Dim DEV_NAME = XmlFieldExistsf(filepath, "DEV_NAME")
+        Dim DEV_NAME = XmlFieldText(filepath, "DEV_NAME")
         ' The name is compared after trimming and lowercasing, so case and surrounding spaces in
         ' the XML do not matter. Any other value, or a missing field, is rejected.
         If DEV_NAME.Trim.ToLower.Equals("pelretia_c12") Then
@@ -30,7 +30,7 @@ Public Class Form1
             ' holds only the file name.
             Me.ToolStripLabel1.Tag = filepath
             Dim hostDict As Dictionary(Of String, String) = New Dictionary(Of String, String)
-            Dim devversion = XmlFieldExists(filepath, "DEV_DATA_MODEL_VER")
+            Dim devversion = XmlFieldNumber(filepath, "DEV_DATA_MODEL_VER")
             ' The picked host is the only host entry, so LoadData pairs it with every known
             ' firmware and device. A missing or non-whole DEV_DATA_MODEL_VER is stored as version
             ' 0.
@@ -49,7 +49,7 @@ Public Class Form1
     ''' same as a real 0. The text goes through Double and back to a string for Integer.TryParse.
     ''' With "." as the decimal separator, "12" and "12.0" give 12, and "12.5" gives 0.
     ''' </summary>
-    Public Function XmlFieldExists(xmlFile As String, fieldName As String) As Integer
+    Public Function XmlFieldNumber(xmlFile As String, fieldName As String) As Integer
 
         Try
             ' 创建 XML 文档对象并加载文件
@@ -64,9 +64,9 @@ Public Class Form1
                 ' 字段存在，返回内容
                 Dim content As String = fieldNode.InnerText.Trim()
                 Dim result As Integer = 0
-                Dim deps = 0.0
-                Double.TryParse(content, deps)
-                Integer.TryParse(deps, result)
+                Dim number = 0.0
+                Double.TryParse(content, number)
+                Integer.TryParse(number, result)
                 Return result ' 返回内容
             Else
                 Return 0 ' 字段不存在
@@ -81,7 +81,7 @@ Public Class Form1
     ''' Returns InnerText untrimmed, or an empty string when the field is missing or the file fails
     ''' to load, so callers trim before comparing.
     ''' </summary>
-    Public Function XmlFieldExistsf(xmlFile As String, fieldName As String) As String
+    Public Function XmlFieldText(xmlFile As String, fieldName As String) As String
 
         Try
             ' 创建 XML 文档对象并加载文件
@@ -362,14 +362,14 @@ Public Class Form1
     Private Sub Button8_Click(sender As Object, e As EventArgs) Handles Button8.Click
         Dim filepath = SelectXmlFile()
         If String.IsNullOrEmpty(filepath) Then Exit Sub
-        Dim DEV_NAME = XmlFieldExistsf(filepath, "DEV_INTERFACE")
+        Dim DEV_INTERFACE = XmlFieldText(filepath, "DEV_INTERFACE")
         ' Three DEV_INTERFACE values are accepted, compared trimmed and case-insensitively.
-        If DEV_NAME.Trim.ToLower.Equals("RS485Active".ToLower) OrElse DEV_NAME.Trim.ToLower.Equals("VirtualObject".ToLower) OrElse DEV_NAME.Trim.ToLower.Equals("RS485Polling".ToLower) Then
+        If DEV_INTERFACE.Trim.ToLower.Equals("RS485Active".ToLower) OrElse DEV_INTERFACE.Trim.ToLower.Equals("VirtualObject".ToLower) OrElse DEV_INTERFACE.Trim.ToLower.Equals("RS485Polling".ToLower) Then
             Me.ToolStripLabel2.Text = Path.GetFileName(filepath)
             Me.ToolStripLabel2.Tag = 2
             Me.ToolStripLabel1.Tag = filepath
             Dim devDict As Dictionary(Of String, String) = New Dictionary(Of String, String)
-            Dim devversion = XmlFieldExists(filepath, "DEV_DATA_MODEL_VER")
+            Dim devversion = XmlFieldNumber(filepath, "DEV_DATA_MODEL_VER")
             devDict.Add(Me.ToolStripLabel2.Text, devversion.ToString)
 
             LoadData(GFirmwareli, GHostli, devDict)

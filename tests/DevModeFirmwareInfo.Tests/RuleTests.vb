@@ -7,15 +7,15 @@ Public Class RuleTests
         Using driver As New ProgramDriver()
             Dim form As New Form1()
             Dim fieldFile = Function(value As String) driver.WriteFile($"field_{value}.xml", $"<Model><A><VER>{value}</VER></A><NAME> Pelretia_C12 </NAME></Model>")
-            Assert.Equal(12, form.XmlFieldExists(fieldFile("12"), "VER"))
-            Assert.Equal(12, form.XmlFieldExists(fieldFile("12.0"), "VER"))
-            Assert.Equal(0, form.XmlFieldExists(fieldFile("12.5"), "VER"))
-            Assert.Equal(0, form.XmlFieldExists(fieldFile("12"), "OTHER"))
-            Assert.Equal(" Pelretia_C12 ", form.XmlFieldExistsf(fieldFile("1"), "NAME"))
-            Assert.Equal("", form.XmlFieldExistsf(fieldFile("1"), "OTHER"))
+            Assert.Equal(12, form.XmlFieldNumber(fieldFile("12"), "VER"))
+            Assert.Equal(12, form.XmlFieldNumber(fieldFile("12.0"), "VER"))
+            Assert.Equal(0, form.XmlFieldNumber(fieldFile("12.5"), "VER"))
+            Assert.Equal(0, form.XmlFieldNumber(fieldFile("12"), "OTHER"))
+            Assert.Equal(" Pelretia_C12 ", form.XmlFieldText(fieldFile("1"), "NAME"))
+            Assert.Equal("", form.XmlFieldText(fieldFile("1"), "OTHER"))
             Dim broken = driver.WriteFile("broken.xml", "<Model>")
-            Assert.Equal(0, form.XmlFieldExists(broken, "VER"))
-            Assert.Equal("", form.XmlFieldExistsf(broken, "NAME"))
+            Assert.Equal(0, form.XmlFieldNumber(broken, "VER"))
+            Assert.Equal("", form.XmlFieldText(broken, "NAME"))
         End Using
     End Sub
 
