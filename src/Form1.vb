@@ -204,7 +204,7 @@ Public Class Form1
         ' 如果用户取消选择，返回 Nothing
         Return Nothing
     End Function
-    Public Function SelecthexFile() As String
+    Public Function SelectHexFile() As String
         Using openFileDialog As New OpenFileDialog()
             ' 设置对话框标题（可选）
             openFileDialog.Title = "请选择 XML 文件"
@@ -380,7 +380,7 @@ Public Class Form1
     End Sub
 
     Private Sub Button12_Click(sender As Object, e As EventArgs) Handles Button12.Click
-        Dim filepath = SelecthexFile()
+        Dim filepath = SelectHexFile()
         If String.IsNullOrEmpty(filepath) Then Exit Sub
         ' The file name without its folder becomes the FTP file name and the firmware key in the
         ' grid.
@@ -444,7 +444,7 @@ Public Class Form1
             Case 1
                 UploadHostFile()
             Case 2
-                UploadDEvFile()
+                UploadDevFile()
             Case 3
                 UploadFirmwareFile()
             Case Is > 3
@@ -606,7 +606,7 @@ Public Class Form1
 
     End Function
 
-    Private Sub UploadDEvFile()
+    Private Sub UploadDevFile()
         If MsgBox("是否填写完设备有效固件", MsgBoxStyle.YesNo, "提示") = MsgBoxResult.No Then Exit Sub
         Dim filepath As String = Me.ToolStripLabel1.Tag
         Dim FtpToPath = $"\Data\Model\485Model\{Me.ToolStripLabel2.Text}"
