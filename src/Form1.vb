@@ -10,7 +10,7 @@ Imports DevModeFirmwareInfo.UTSModule
 Public Class Form1
     Public DbConnString As String = "Server=db.example;Port=3307;Database=pelretia_rcu_db;Uid=<db-user>;Pwd=<db-password>;charset=utf8;"
     ''' <summary>
-    ''' Name-to-version lists filled by QueryCount. They are Nothing until the form loads.
+    ''' Name-to-version lists filled by QueryNameLists. They are Nothing until the form loads.
     ''' </summary>
     Public GFirmwareli As Dictionary(Of String, String)
     Public GHostli As Dictionary(Of String, String)
@@ -233,7 +233,7 @@ Public Class Form1
     Public FtpPort As Integer = 50
     Public FtpUser As String = "<ftp-user>"
     Public FtpPwd As String = "<ftp-password>"
-    Public Sub QueryCount()
+    Public Sub QueryNameLists()
         ' The dictionaries are created before the try block, so after load they are never Nothing,
         ' even when the database cannot be reached. A failure part way through keeps the lists
         ' loaded so far and shows no message.
@@ -352,10 +352,10 @@ Public Class Form1
 
     Private Sub Form1_Load(sender As Object, e As EventArgs) Handles Me.Load
         ' The FTP parameters must be set before a pick or upload reaches FtpFileExists or
-        ' FtpUpload2. QueryCount must run before a pick, because LoadData iterates the three
+        ' FtpUpload2. QueryNameLists must run before a pick, because LoadData iterates the three
         ' dictionaries.
         UtsFtp.InitConnectParams(Me.FtpHost, Me.FtpPort, Me.FtpUser, Me.FtpPwd)
-        Me.QueryCount()
+        Me.QueryNameLists()
         QueryData("tbl_devmode_firmware_info")
     End Sub
 
@@ -451,7 +451,7 @@ Public Class Form1
                 MsgBox("发布失败，未设置设备有效固件")
         End Select
         ' Reloading the name lists lets the next pick include the names just inserted.
-        Me.QueryCount()
+        Me.QueryNameLists()
         Me.QueryData("tbl_devmode_firmware_info")
     End Sub
     Private Sub UploadFirmwareFile()
@@ -483,7 +483,7 @@ Public Class Form1
                 Dim DevVersion As String
                 ' Gives uppercase hex without dashes, 32 characters for the 16-byte MD5 of the
                 ' local file.
-                Dim MD5Val = GetStringMd5(filepath)
+                Dim MD5Val = GetFileMd5(filepath)
                 Dim Stringli = New StringBuilder()
                 Dim FirmwareDescript = Me.ToolStripLabel2.Text.Split("_")
                 Dim PC_MAC = GetMACaddress()
@@ -553,7 +553,7 @@ Public Class Form1
                 Dim FirmwareName As String
                 Dim DevName As String
                 Dim DevVersion As String
-                Dim MD5Val = GetStringMd5(filepath)
+                Dim MD5Val = GetFileMd5(filepath)
                 Dim Stringli = New StringBuilder()
 
                 For i As Integer = 1 To Me.Grid1.Rows - 1
@@ -633,7 +633,7 @@ Public Class Form1
                 Dim FirmwareName As String
                 Dim DevName As String
                 Dim DevVersion As String
-                Dim MD5Val = GetStringMd5(filepath)
+                Dim MD5Val = GetFileMd5(filepath)
                 Dim Stringli = New StringBuilder()
 
                 For i As Integer = 1 To Me.Grid1.Rows - 1
@@ -667,7 +667,7 @@ Public Class Form1
     ''' <summary>
     ''' Reads the whole file into memory before hashing.
     ''' </summary>
-    Public Function GetStringMd5(filePath As String) As String
+    Public Function GetFileMd5(filePath As String) As String
         Dim Bytes() As Byte
         Bytes = System.IO.File.ReadAllBytes(filePath)
         Dim byteA As Byte() = System.Security.Cryptography.MD5.Create().ComputeHash(Bytes)
@@ -719,7 +719,7 @@ Public Class Form1
 
         Dim FileName = Path.GetFileName(filepath)
         Dim UploadDateTime = Now.ToString("yyyy-MM-dd HH:mm:ss.fff")
-        Dim MD5Val = GetStringMd5(filepath)
+        Dim MD5Val = GetFileMd5(filepath)
         Dim Author = SqlText(Me.TextBox1.Text.Trim)
         Dim sqlstring As String
         Dim Stringli = New StringBuilder()
@@ -749,7 +749,7 @@ Public Class Form1
     ''' The three preview buttons share this handler.
     ''' </summary>
     Private Sub Button4_Click(sender As Object, e As EventArgs) Handles Button9.Click, Button5.Click, Button4.Click
-        Me.QueryCount()
+        Me.QueryNameLists()
         QueryData("tbl_devmode_firmware_info")
     End Sub
 
