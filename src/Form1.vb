@@ -1,4 +1,3 @@
-Imports System.Data.SQLite
 Imports System.ComponentModel
 Imports System.Data
 Imports System.IO
@@ -393,7 +392,7 @@ Public Class Form1
             Dim firmDict As Dictionary(Of String, String) = New Dictionary(Of String, String)
             ' Part 3 exists because the name check required six parts. It is read as two hex
             ' digits, so "1A" is stored as version 26 and an unreadable field as -1.
-            Dim fileversion = Hex2ToInt(FirmwareDescript(3).ToString)
+            Dim fileversion = Hex2ToInt(FirmwareDescript(3))
 
             firmDict.Add(Me.ToolStripLabel2.Text, fileversion.ToString)
 
@@ -413,7 +412,7 @@ Public Class Form1
         If nameli.Length = 6 AndAlso nameli(1).ToLower.Equals("a") AndAlso nameli(0).ToLower.Equals("c1f") AndAlso
            (nameli(5).ToLower.Equals("m") Or nameli(5).ToLower.Equals("nm")) AndAlso
            (nameli(2).ToLower.Equals("l2") Or nameli(2).ToLower.Equals("l4")) AndAlso
-            (IsNumeric(Hex2ToInt(nameli(3).ToString)) AndAlso IsNumeric(nameli(4))) Then
+            (IsNumeric(Hex2ToInt(nameli(3))) AndAlso IsNumeric(nameli(4))) Then
             Return True
         Else
             Return False
